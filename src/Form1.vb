@@ -116,7 +116,7 @@ Public Class Form1
         ElseIf e.KeyCode = Keys.Decimal Then
             Dot()
         ElseIf e.KeyCode = Keys.U Then
-            UnderlayOut()
+            ButtonUnderlayOut_Click(sender, e)
         ElseIf e.KeyCode = Keys.R Then
             UnderlayIn()
         ElseIf e.KeyCode = Keys.C Then
@@ -304,27 +304,23 @@ Public Class Form1
     Sub UnderlayOut()
         Try
             RoomArea = AnswerBox.Text
-        Catch
-            AnswerBox.Text = "Error"
-        End Try
-        Try
             ' Worked example with an area of 40 and RollArea 15.07: Floor(2.654) gives 2 rolls.
             ' The leftover is 40 - 30.14 = 9.86 m², and 9.86 / 1.37 gives about 7.197.
             NoOfRolls = Math.Floor(RoomArea / RollArea)
             RoomExtra = RoomArea - (NoOfRolls * RollArea)
             NoOfExtra = RoomExtra / 1.37
+            AnswerBox.Text = "Rolls: " & NoOfRolls & ", Lin Metres: "
+            ' This keeps one decimal digit by cutting the text, not by rounding. If the third
+            ' character is the dot, four characters are kept ("12.345" gives "12.3"). Otherwise three
+            ' are kept ("7.197" gives "7.1").
+            If Mid(NoOfExtra.ToString, 3, 1) = "." Then
+                AnswerBox.Text = NoOfRolls & " Rolls, " & Mid(NoOfExtra.ToString, 1, 4) & " Lin Metres"
+            Else
+                AnswerBox.Text = NoOfRolls & " Rolls, " & Mid(NoOfExtra.ToString, 1, 3) & " Lin Metres"
+            End If
         Catch
             AnswerBox.Text = "Error"
         End Try
-        AnswerBox.Text = "Rolls: " & NoOfRolls & ", Lin Metres: "
-        ' This keeps one decimal digit by cutting the text, not by rounding. If the third
-        ' character is the dot, four characters are kept ("12.345" gives "12.3"). Otherwise three
-        ' are kept ("7.197" gives "7.1").
-        If Mid(NoOfExtra.ToString, 3, 1) = "." Then
-            AnswerBox.Text = NoOfRolls & " Rolls, " & Mid(NoOfExtra.ToString, 1, 4) & " Lin Metres"
-        Else
-            AnswerBox.Text = NoOfRolls & " Rolls, " & Mid(NoOfExtra.ToString, 1, 3) & " Lin Metres"
-        End If
         LogoPic.Select()
     End Sub
 #End Region
