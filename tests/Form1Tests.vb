@@ -80,8 +80,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub UnderlayDispatchedOnTextThatCannotBeConvertedGivesError()
         With Calc
+            Press(.Button4, .Button0, .ButtonUnderlayOut)
             For Each entry As String In New String() {"", "Error", "30.14m²"}
-                Press(.Button4, .Button0, .ButtonUnderlayOut)
                 .AnswerBox.Text = entry
                 Assert.Equal("Error", Press(.ButtonUnderlayOut))
                 Assert.Same(.LogoPic, .ActiveControl)
