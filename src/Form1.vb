@@ -275,7 +275,9 @@ Public Class Form1
         LogoPic.Select()
     End Sub
     Sub Clear()
-        num1 = num2 = total = 0
+        num1 = 0
+        num2 = 0
+        total = 0
         sign = Nothing
         AnswerBox.Text = ""
         LogoPic.Select()

@@ -78,10 +78,10 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub UnderlayDispatchedOnTextThatCannotBeConvertedGivesError()
+    Public Sub UnderlayDispatchedOnTextOrRollsThatCannotBeConvertedGivesError()
         With Calc
             Press(.Button4, .Button0, .ButtonUnderlayOut)
-            For Each entry As String In New String() {"", "Error", "30.14m²"}
+            For Each entry As String In New String() {"", "Error", "30.14m²", "99999999999999"}
                 .AnswerBox.Text = entry
                 Assert.Equal("Error", Press(.ButtonUnderlayOut))
                 Assert.Same(.LogoPic, .ActiveControl)
